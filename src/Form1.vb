@@ -23,7 +23,7 @@ Public Class Form1
 
     Private Sub MenuItem5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem5.Click
         '关于按钮
-        Dim frm As Form2 = New Form2
+        Dim frm As About = New About
         frm.Show()
     End Sub
 

@@ -1,4 +1,4 @@
-Public Class Form2
+Public Class About
 
     ''' <summary>
     ''' Closes only this about form. The main form stays open.
