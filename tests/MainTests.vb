@@ -55,6 +55,24 @@ Public Class MainTests
     End Sub
 
     <Fact>
+    Public Sub RestartAnsweredYesAsksTheDeviceAndNoDoesNot()
+        ClearStart()
+        AddEntry("calendar", 8)
+        IO.File.Delete("KernelIoControl.log")
+        Using form As New Main
+            form.Show()
+            Dim answer As New MessageBoxAnswer("No")
+            form.MenuItem4.PerformClick()
+            Assert.Equal({"重启设备", "你确定要重启动吗？"}, {answer.Caption, answer.Message})
+            Assert.False(IO.File.Exists("KernelIoControl.log"))
+
+            answer = New MessageBoxAnswer("Yes")
+            form.MenuItem4.PerformClick()
+            Assert.Equal({"KernelIoControl 0x0101003C"}, IO.File.ReadAllLines("KernelIoControl.log"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExitClosesTheProgram()
         ClearStart()
         AddEntry("calendar", 8)
