@@ -110,10 +110,11 @@ Public Class Main
                 End If
             End If
 
+            Dim index As Integer = Me.ListBox1.SelectedIndex
             ' 重新绑定排序 listbox
             BindList()
             ' 重新选择提升下移项目
-            Me.ListBox1.SelectedIndex -= 1
+            Me.ListBox1.SelectedIndex = index - 1
         End If
     End Sub
 
@@ -171,10 +172,11 @@ Public Class Main
                     regKey2.SetValue("FavoriteOrder", FavoriteOrder1, Microsoft.Win32.RegistryValueKind.Binary)
                 End If
             End If
+            Dim index As Integer = Me.ListBox1.SelectedIndex
             ' 重新绑定排序 listbox
             BindList()
             ' 重新选择提升下移项目
-            Me.ListBox1.SelectedIndex += 1
+            Me.ListBox1.SelectedIndex = index + 1
         End If
     End Sub
 
