@@ -54,6 +54,8 @@ Public Class Form1
             End If
             rk.SetValue("Rank", rank2, RegistryValueKind.DWord)
             rk2.SetValue("Rank", rank, RegistryValueKind.DWord)
+            rk.Close()
+            rk2.Close()
             ' Rebinding rebuilds the list from the registry and loses the selection, so the index
             ' is saved first and reapplied after.
             Call BindList()
@@ -77,6 +79,8 @@ Public Class Form1
             End If
             rk.SetValue("Rank", rank2, RegistryValueKind.DWord)
             rk2.SetValue("Rank", rank, RegistryValueKind.DWord)
+            rk.Close()
+            rk2.Close()
             Call BindList()
             ListBox1.SelectedIndex = index + 1
         End If
@@ -109,11 +113,13 @@ Public Class Form1
         For Each keyname As String In rk.GetSubKeyNames
             Dim rk2 As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Security\Shell\StartInfo\Start\" & keyname)
             Dim rank As Long = rk2.GetValue("Rank")
+            rk2.Close()
             Dim dr As DataRow = dt.NewRow
             dr("Name") = keyname
             dr("Rank") = rank
             dt.Rows.Add(dr)
         Next
+        rk.Close()
         Dim dv As New DataView
         dv.Table = dt
         ' Higher Rank values are listed first. The up and down buttons rely on this order to pick

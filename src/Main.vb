@@ -109,6 +109,8 @@ Public Class Main
                     regKey2.SetValue("FavoriteOrder", FavoriteOrder1, Microsoft.Win32.RegistryValueKind.Binary)
                 End If
             End If
+            regKey1.Close()
+            regKey2.Close()
 
             Dim index As Integer = Me.ListBox1.SelectedIndex
             ' 重新绑定排序 listbox
@@ -172,6 +174,8 @@ Public Class Main
                     regKey2.SetValue("FavoriteOrder", FavoriteOrder1, Microsoft.Win32.RegistryValueKind.Binary)
                 End If
             End If
+            regKey1.Close()
+            regKey2.Close()
             Dim index As Integer = Me.ListBox1.SelectedIndex
             ' 重新绑定排序 listbox
             BindList()
@@ -254,6 +258,7 @@ Public Class Main
 
             ' 检查是否收藏
             FavoriteOrder = CType(myKey.GetValue("FavoriteOrder"), Byte())
+            myKey.Close()
 
             ' 加入到 dataview，列出项目
             dr = dt.NewRow
@@ -263,6 +268,7 @@ Public Class Main
             dr("FavoriteOrder") = FavoriteOrder
             dt.Rows.Add(dr)
         Next
+        regkey.Close()
 
         ' 创建 dataview 排序
         Dim dtv As New DataView
