@@ -66,7 +66,7 @@ Partial Class About
         Me.Label4.Size = New System.Drawing.Size(233, 90)
         Me.Label4.Text = "说明：排序完成后需要重启设备才能看到排序后的效果！"
         '
-        'Form2
+        'About
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
@@ -77,7 +77,7 @@ Partial Class About
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.Label1)
         Me.Menu = Me.mainMenu1
-        Me.Name = "Form2"
+        Me.Name = "About"
         Me.Text = "关于"
         Me.ResumeLayout(False)
 

@@ -119,7 +119,7 @@ Partial Class Main
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.Label1)
         Me.Menu = Me.mainMenu1
-        Me.Name = "Form1"
+        Me.Name = "Main"
         Me.Text = "开始菜单排序"
         Me.ResumeLayout(False)
 
