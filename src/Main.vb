@@ -292,7 +292,7 @@ Public Class Main
     ' function to convert control code components into control code
     Private Function CTL_CODE(ByVal DeviceType As Integer, ByVal [Func] As Integer, ByVal Method As Integer, ByVal Access As Integer) As Integer
         ' For the reboot call this gives (&H101 << 16) Or (15 << 2) = &H0101003C.
-        Return CInt(DeviceType << 16 Or Access << 14 Or [Func] << 2 Or Method)
+        Return DeviceType << 16 Or Access << 14 Or [Func] << 2 Or Method
     End Function
 
     Private Function ResetPocketPC() As Integer
